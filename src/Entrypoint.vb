@@ -73,8 +73,9 @@ Public Class Entrypoint
 
     <STAThread>
     Public Shared Sub Main(ByVal cmdArgs() As String)
-        AddHandler System.AppDomain.CurrentDomain.UnhandledException, AddressOf TELTANORExceptionManager.TELTANORUnhandledApplicationExceptionHandler
-        AddHandler Application.ThreadException, AddressOf TELTANORExceptionManager.TELTANORThreadExceptionHandler
+        Dim handlers As New Entrypoint()
+        AddHandler System.AppDomain.CurrentDomain.UnhandledException, AddressOf handlers.TELTANORUnhandledExceptionHandler
+        AddHandler Application.ThreadException, AddressOf handlers.TELTANORThreadExceptionHandler
 
         ' TELTANOR Initialization
         ServiceProxy.PushGlobalInfoToNetBase()

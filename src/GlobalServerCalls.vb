@@ -1,5 +1,5 @@
 Imports LorroZo.TELTANORNetBase
-Imports LorroZo.QSSNETBase.TELTANORSocketProxy
+Imports LorroZo.TELTANORNetBase.TELTANORSocketProxy
 Imports LorroZo.Databases.GLDSYS
 Imports LorroZo.Common
 Imports LorroZo.Common.GetSecurityLib

@@ -660,6 +660,42 @@ Partial Public Class frmUploadFile
         End Try
         EnableDisableFields()
     End Sub
+    '****************************************************************************
+    'Private Sub SaveData()
+    '
+    'summary: upload the held file or reference with its description, through AttachemntUpdated
+    '****************************************************************************
+    Private Sub SaveData()
+        Try
+            If txtDesc.Text.Trim = "" Then
+                MsgBox("A description must be entered.", MsgBoxStyle.OkOnly, "Upload File")
+                Exit Sub
+            End If
+            Me.Enabled = False
+            _holdUploadFileData = New AttachmentObjects.AttachmentsUploadFileData
+            With _holdUploadFileData
+                .District = _District
+                .Year = getFullYear(_Year)
+                .AppID = GetAppIDCode(_AppId)
+                .DocumentType = Convert.ToString(If(cboDocType.SelectedValue, GetDocTypeCode(_DocType))).Trim
+                .Key = _Key
+                .Description = txtDesc.Text
+                .FileType = Convert.ToString(cboFileType.SelectedValue).Trim
+                .FileAsString = _holdFileString
+            End With
+            If AttachemntUpdated() Then
+                RaiseEvent AttachmentAdded()
+                Me.Enabled = True
+                Me.Close()
+            Else
+                Me.Enabled = True
+                MsgBox(_holdUploadFileData.DBErrorMessage, MsgBoxStyle.OkOnly, "Upload File")
+            End If
+        Catch ex As Exception
+        Finally
+            Me.Enabled = True
+        End Try
+    End Sub
     Private Sub DisplayStatus(ByVal msg As String)
         setStatusMessage(Me, msg)
     End Sub

@@ -24,6 +24,7 @@ Public Module modGlobal
     Friend glngLogFile As Integer
     Friend glngloggingLevel As Integer
 
+    Friend Const SW_SHOWNORMAL As Integer = 1
     Friend Declare Ansi Function ShellExecuteA Lib "shell32.dll" (ByVal hWnd As IntPtr, ByRef lpOperation As String, ByRef lpFile As String, ByRef lpParameters As String, ByRef lpDirectory As String, ByVal nShowCmd As Integer) As IntPtr
 
     ''' <summary>

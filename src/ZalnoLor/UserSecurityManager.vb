@@ -3028,7 +3028,7 @@ Friend Class UserSecurityManager
             Try
                 ' UserDiNo is used as a 1-based position in the map. A value below 1 or above 99
                 ' makes the Mid statement throw, and the Catch then leaves the map unchanged.
-                Mid(holdAccess, QSSNETBase.TELTANORClass.UserDiNo, 1) = "Y"
+                Mid(holdAccess, TELTANORNetBase.TELTANORClass.UserDiNo, 1) = "Y"
             Catch
                 'NSF
             End Try
