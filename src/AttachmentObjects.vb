@@ -26,7 +26,20 @@ Namespace Global.AttachmentObjects
         <DataMember> Public Property DocumentType As String = ""
         <DataMember> Public Property Key As String = ""
         <DataMember> Public Property HasFiles As Boolean
-        <DataMember> Public Property Attachment_DataSet As DataSet = New DataSet
+        <DataMember> Public Property Attachment_DataSet As DataSet = NewAttachmentDataSet()
+
+        ''' <summary>
+        ''' The list of attachments: table "Table1" with the columns that the grid binds.
+        ''' </summary>
+        Private Shared Function NewAttachmentDataSet() As DataSet
+            Dim table As New DataTable("Table1")
+            For Each name In {"gDocType", "gDocID", "gDocDate", "gKey", "gDescription", "gFileType", "gUploadDate", "gTimesViewed", "gLastUser", "gLastUserDate", "gLastUserTime", "gDistrict", "gDeleted"}
+                table.Columns.Add(name, If(name = "gDocID" OrElse name = "gTimesViewed", GetType(Integer), GetType(String)))
+            Next
+            Dim dataSet As New DataSet
+            dataSet.Tables.Add(table)
+            Return dataSet
+        End Function
     End Class
 
     <DataContract>
