@@ -62,7 +62,8 @@ Namespace Global.AttachmentObjects
     ''' <summary>
     ''' An upload goes in three kinds of call: mModeClear starts it, mModeUpdate sends RecordCount
     ''' records of 132 characters in RecordValue, and mModeClose stores the attachment, the reply
-    ''' holding its DocID in FileNumber. The held content itself stays on this side.
+    ''' holding its DocID in FileNumber. Each reply replaces the sender's copy, so the held content
+    ''' travels with every call.
     ''' </summary>
     <DataContract>
     Public Class AttachmentsUploadFileData
@@ -86,7 +87,7 @@ Namespace Global.AttachmentObjects
         <DataMember> Public Property RecordValue As String = ""
         <DataMember> Public Property FileNumber As String = ""
 
-        Public Property FileAsString As String = ""
+        <DataMember> Public Property FileAsString As String = ""
 
         ''' <summary>
         ''' The held content in pieces of 128 characters, the last one shorter.

@@ -221,7 +221,7 @@ Public Class Entrypoint
                             pdfReader.MaximizeWindow = True
                             pdfReader.ShowPDFFile(DocID & "." & FileType, TELTANORPathDataQCCUser & "\temp\", __UseQSSPDFReader)
                         Else
-                            System.Diagnostics.Process.Start(FilePath)
+                            ShellExecuteA(IntPtr.Zero, "open", FilePath, "", "", SW_SHOWNORMAL)
                         End If
                         Exit Sub
                     Else    ' Overwrite existing file
@@ -258,7 +258,7 @@ Public Class Entrypoint
                             pdfReader.MaximizeWindow = True
                             pdfReader.ShowPDFFile(vFileData.GetFileName, TELTANORPathDataQCCUser & "\temp\", __UseQSSPDFReader)
                         Else
-                            System.Diagnostics.Process.Start(filePathBase)
+                            ShellExecuteA(IntPtr.Zero, "open", filePathBase, "", "", SW_SHOWNORMAL)
                         End If
                     End If
                 Catch except As Exception

@@ -25,7 +25,7 @@ Public Module modGlobal
     Friend glngloggingLevel As Integer
 
     Friend Const SW_SHOWNORMAL As Integer = 1
-    Friend Declare Ansi Function ShellExecuteA Lib "shell32.dll" (ByVal hWnd As IntPtr, ByRef lpOperation As String, ByRef lpFile As String, ByRef lpParameters As String, ByRef lpDirectory As String, ByVal nShowCmd As Integer) As IntPtr
+    Friend Declare Ansi Function ShellExecuteA Lib "shell32.dll" (ByVal hWnd As IntPtr, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As IntPtr
 
     ''' <summary>
     ''' The result is always in MB or GB. The "bytes" text survives only if a later line raises an
