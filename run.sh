@@ -50,9 +50,10 @@ case "${1:-}" in
         build tests/AttachmentsManager.Tests.vbproj "$TESTS_OUT"
         setup_environment
         status=0
-        mono "$(find ~/.nuget/packages/xunit.runner.console -name xunit.console.exe -path '*net48*' | head -1)" \
+        rm -f "$TESTS_OUT/results.xml"
+        mono --debug "$(find ~/.nuget/packages/xunit.runner.console -name xunit.console.exe -path '*net48*' | head -1)" \
             "$TESTS_OUT/AttachmentsManager.Tests.dll" -noshadow -parallel none -xml "$TESTS_OUT/results.xml" || status=$?
-        summary=$(grep -o '<assembly [^>]*>' "$TESTS_OUT/results.xml")
+        summary=$(grep -o "<assembly [^>]*>" "$TESTS_OUT/results.xml") || { echo "0 passed, 1 failed"; exit 1; }
         attribute() { echo "$summary" | sed -n "s/.* $1=\"\([0-9]*\)\".*/\1/p"; }
         echo "$(attribute passed) passed, $(( $(attribute failed) + $(attribute errors) )) failed, $(attribute skipped) skipped"
         exit $status

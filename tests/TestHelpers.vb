@@ -73,8 +73,10 @@ Public Class Ui
 
     ''' <summary>The texts of the message boxes that were answered, in order.</summary>
     Public ReadOnly Messages As New List(Of String)
-    ''' <summary>The answers to give to message boxes, in order; OK or Yes when none is left.</summary>
+    ''' <summary>The answers to give to message boxes, in order; OK when none is left.</summary>
     Public ReadOnly Answers As New Queue(Of DialogResult)
+    ''' <summary>The file to pick in the next file dialog, as a user who types its name and presses Open.</summary>
+    Public Property FileToChoose As String
     ''' <summary>Called once for each other modal form that opens.</summary>
     Public Property OnDialog As Action(Of Form)
     Private ReadOnly _handled As New HashSet(Of Form)
@@ -105,28 +107,53 @@ Public Class Ui
     End Sub
 
     Private Sub Watch(ByVal sender As Object, ByVal e As EventArgs)
+        Try
+            WatchForms()
+        Catch ex As Exception
+            Console.Error.WriteLine("Watch: " & ex.ToString())
+        End Try
+    End Sub
+
+    Private Sub WatchForms()
         For Each f In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Visible OrElse _handled.Contains(f) Then Continue For
             If f.GetType().Name = "MessageBoxForm" Then
                 _handled.Add(f)
                 Messages.Add(CStr(Field(f, "msgbox_text")))
                 Dim answer As DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
-                Dim buttons = CType(Field(f, "buttons"), Button()).Where(Function(b) b IsNot Nothing)
-                Dim chosen = If(buttons.FirstOrDefault(Function(b) b.DialogResult = answer), buttons.FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes OrElse b.DialogResult = DialogResult.OK))
-                chosen.PerformClick()
+                Later(Sub() f.DialogResult = answer)
+            ElseIf f.GetType().Name = "DialogForm" AndAlso FileToChoose IsNot Nothing Then
+                _handled.Add(f)
+                Dim dialog = CType(Field(f, "owner"), FileDialog)
+                CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = FileToChoose
+                FileToChoose = Nothing
+                Later(Sub() Invoke(dialog, "OnClickOpenSaveButton", dialog, EventArgs.Empty))
             ElseIf f.Modal AndAlso OnDialog IsNot Nothing Then
                 _handled.Add(f)
-                OnDialog.Invoke(f)
+                Dim handler As Action(Of Form) = OnDialog
+                Later(Sub() handler(f))
             End If
         Next
     End Sub
 
     ''' <summary>
-    ''' Picks a file in an open file dialog, as a user who types its name and presses Open.
+    ''' Runs the action from the message loop once the watcher's tick is over, so that the watcher
+    ''' sees the modal windows that the action opens.
     ''' </summary>
-    Public Shared Sub ChooseFile(ByVal dialog As FileDialog, ByVal fileName As String)
-        CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = fileName
-        CType(Field(dialog, "openSaveButton"), Button).PerformClick()
+    Public Shared Sub Later(ByVal action As Action)
+        Dim once As New Windows.Forms.Timer With {.Interval = 1}
+        AddHandler once.Tick,
+            Sub()
+                once.Stop()
+                once.Dispose()
+                action()
+            End Sub
+        once.Start()
+    End Sub
+
+    ''' <summary>Clicks the item once it is enabled, as a user waits for a button to come on.</summary>
+    Public Shared Sub ClickWhenEnabled(ByVal item As ToolStripItem)
+        If item.Enabled Then item.PerformClick() Else Later(Sub() ClickWhenEnabled(item))
     End Sub
 
     Public Shared Function Field(ByVal target As Object, ByVal name As String) As Object
@@ -140,7 +167,11 @@ Public Class Ui
     End Function
 
     Public Shared Function Invoke(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+        Dim type As Type = target.GetType()
+        Do While type.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance) Is Nothing
+            type = type.BaseType
+        Loop
+        Return type.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
     End Function
 
     ''' <summary>Lets the forms run for a moment.</summary>

@@ -12,7 +12,7 @@ Namespace Global.LorroZo.TELTANORNetBase
 
         Private Shared ReadOnly Property SettingsFile As String
             Get
-                Return Environment.GetEnvironmentVariable("APPDATA") & "\teltanor\settings\" & Reflection.Assembly.GetEntryAssembly().GetName().Name & ".xml"
+                Return Environment.GetEnvironmentVariable("APPDATA") & "\teltanor\settings\" & GetType(QSSXDSProxy).Assembly.GetName().Name & ".xml"
             End Get
         End Property
 

@@ -45,7 +45,7 @@ Namespace Global.LorroZo.TELTANORNetBase
                 If client.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory Then IO.Directory.CreateDirectory(client.PickupDirectoryLocation)
                 Dim section = CType(ConfigurationManager.GetSection("system.net/mailSettings/smtp"), Net.Configuration.SmtpSection)
                 Using mail As New MailMessage(section.From, ConfigurationManager.AppSettings("ExceptionEmailTo"))
-                    mail.Subject = "Exception in " & Reflection.Assembly.GetEntryAssembly()?.GetName().Name & " on " & Environment.MachineName & ": " & ex.GetType().Name
+                    mail.Subject = "Exception in " & GetType(TELTANORExceptionManager).Assembly.GetName().Name & " on " & Environment.MachineName & ": " & ex.GetType().Name
                     mail.Body = "User: " & Environment.UserName & vbCrLf & "Time: " & Now.ToString() & vbCrLf & vbCrLf & GetExceptionDetail(ex)
                     client.Send(mail)
                 End Using

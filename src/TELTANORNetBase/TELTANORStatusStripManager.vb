@@ -47,7 +47,7 @@ Namespace Global.LorroZo.TELTANORNetBase
             _message.Visible = showMessage
             _progressbar.Visible = showProgressbar
             If stripMode = TELTANORStatusStripMode.SIMPLE_MESSAGE_PANEL Then Exit Sub
-            Dim version = Reflection.Assembly.GetEntryAssembly()?.GetName().Version
+            Dim version = GetType(TELTANORStatusStripManager).Assembly.GetName().Version
             Dim panels = {
                 (showDistrict, "Dist " & TELTANORClass.UserDiNo.ToString("000")),
                 (showYear, "FY " & TELTANORClass.UserYear),
@@ -55,7 +55,7 @@ Namespace Global.LorroZo.TELTANORNetBase
                 (showMode AndAlso stripMode = TELTANORStatusStripMode.mDEFAULT, formMode.ToString()),
                 (showDate, Today.ToShortDateString()),
                 (showTime, Now.ToShortTimeString()),
-                (showVersion, If(version Is Nothing, "", "v" & version.ToString()))}
+                (showVersion, "v" & version.ToString())}
             For Each panel In panels
                 If panel.Item1 Then _strip.Items.Add(New ToolStripStatusLabel(panel.Item2) With {.BorderSides = ToolStripStatusLabelBorderSides.Left})
             Next
