@@ -1,3 +1,4 @@
+Imports System.Diagnostics
 Imports System.Text
 Imports LorroZo.TELTANORNetBase
 Imports LorroZo.WCFServices.Services
@@ -98,8 +99,186 @@ Public Class JobTests
                 ' Viewing again asks before overwriting; No opens the copy already there.
                 ui.Answers.Enqueue(DialogResult.No)
                 form.tsbDisplayFile.PerformClick()
+                Ui.Pump()
                 Assert.StartsWith("Overwrite aleady existing file?", ui.Messages.Last())
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AReferenceThatIsNotAWebAddressIsReportedInsteadOfOpened()
+        Ui.Run(
+            Sub(ui)
+                Dim form = OpenViewFiles(NewKey())
+                AttachReference(ui, form, "\\server\share\memo.doc", "Memo")
+                Assert.Equal("The attachment reference is not a web address (\\server\share\memo.doc)", ui.NextMessage(AddressOf form.tsbDisplayFile.PerformClick))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub UploadRefusesAFileOverItsModulesLimitAndABlankDescription()
+        Ui.Run(
+            Sub(ui)
+                ' Payments (PM) may take 1 KB in the tests' security records.
+                Dim form = OpenViewFiles(NewKey(), DocType.mAcctsPayable_OnlyVendors)
+                ui.FileToChoose = TestFile("big.pdf", AllBytes(2000))
+                ui.OnDialog = Sub(dialog) dialog.Close()
+                form.tsbImport.PerformClick()
+                Ui.Pump()
+                Assert.Equal("The file length exceeds the maximum allowed size.", ui.Messages.Last())
+                ui.OnDialog =
+                    Sub(dialog)
+                        Dim upload = CType(dialog, frmUploadFile)
+                        upload.txtURL.Text = "https://example.com/"
+                        upload.txtDesc.Text = ""
+                        upload.tsbSave.PerformClick()
+                        upload.Close()
+                    End Sub
+                form.tsbURL.PerformClick()
+                Ui.Pump()
+                Assert.Equal("A description must be entered.", ui.Messages.Last())
+                Assert.Equal(0, form.grdMain.RowCount)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ChangeReferenceAndChangeDescriptionAskForWhatIsMissingAndShowTheChange()
+        Ui.Run(
+            Sub(ui)
+                Dim form = OpenViewFiles(NewKey())
+                AttachReference(ui, form, "https://example.com/old", "Old")
+                ui.OnDialog =
+                    Sub(dialog)
+                        Dim change = CType(dialog, frmUploadFileChange)
+                        Assert.Equal("https://example.com/old", change.txtURL.Text)
+                        change.txtDesc.Text = ""
+                        change.tsbSave.PerformClick()
+                        change.txtDesc.Text = "New"
+                        change.txtURL.Text = " "
+                        change.tsbSave.PerformClick()
+                        change.txtURL.Text = "https://example.com/new"
+                        change.tsbSave.PerformClick()
+                    End Sub
+                form.tsbChangeURL.PerformClick()
+                Ui.Pump()
+                Assert.Equal({"A description must be entered.", "A reference must be entered."}, ui.Messages.Skip(ui.Messages.Count - 2))
+                Assert.Equal({"New"}, Column(form, 4))
+                Dim stored = ServiceProxy.RetrieveFileCommand(New AttachmentObjects.AttachmentsRetrieveFileData With {.DocID = Column(form, 1).Single()})
+                Assert.Equal("https://example.com/new", stored.FileAsString)
+
+                ui.OnDialog =
+                    Sub(dialog)
+                        Dim change = CType(dialog, frmUploadChgDesc)
+                        change.txtDesc.Text = " "
+                        change.tsbSave.PerformClick()
+                        change.txtDesc.Text = "Renamed"
+                        change.tsbSave.PerformClick()
+                    End Sub
+                form.tsbChangeDesc.PerformClick()
+                Ui.Pump()
+                Assert.Equal("A description must be entered.", ui.Messages.Last())
+                Assert.Equal({"Renamed"}, Column(form, 4))
+                form.tsbRefresh.PerformClick()
+                Assert.Equal({"Renamed"}, Column(form, 4))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SuperUserDeletesUndeletesAndPermanentlyDeletes()
+        Ui.Run(
+            Sub(ui)
+                Dim form = OpenViewFiles(NewKey())
+                AttachReference(ui, form, "https://example.com/a", "A")
+                Assert.True(form.grdMain.Columns("Deleted").Visible)
+                form.tsbDelete.PerformClick()
+                Assert.Equal({"Y"}, Column(form, 12))
+                form.tsbUnDelete.PerformClick()
+                Assert.Equal({""}, Column(form, 12))
+                form.tsbDelete.PerformClick()
+                ui.Answers.Enqueue(DialogResult.No)
+                form.tsbDelete.PerformClick()
+                Ui.Pump()
+                Assert.Equal("Are you sure you want to permanently delete this attachment?", ui.Messages.Last())
+                Assert.Equal({"Y"}, Column(form, 12))
+                ui.Answers.Enqueue(DialogResult.Yes)
+                form.tsbDelete.PerformClick()
+                Assert.Equal(0, form.grdMain.RowCount)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ViewOnlyRecordsTurnOffUploadsAndRowActions()
+        Ui.Run(
+            Sub(ui)
+                Dim key As String = NewKey()
+                Dim requisitions = OpenViewFiles(key)
+                Assert.True(requisitions.tsbImport.Enabled AndAlso requisitions.tsbURL.Enabled)
+                ' Purchase orders are only viewed in the tests' security records.
+                Dim orders = OpenViewFiles(key, DocType.DoingBusinessAs)
+                Assert.False(orders.tsbImport.Enabled OrElse orders.tsbURL.Enabled OrElse orders.mnuImport.Enabled)
+                Assert.False(orders.tsbDelete.Enabled OrElse orders.tsbChangeDesc.Enabled)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnUnknownDocIDIsAnsweredWithAnError()
+        Dim retrieved = ServiceProxy.RetrieveFileCommand(New AttachmentObjects.AttachmentsRetrieveFileData With {.DocID = "999999"})
+        Assert.True(retrieved.HadDBError)
+        Assert.Contains("999999", retrieved.DBErrorMessage)
+        Assert.True(ServiceProxy.DeleteFileCommand(New AttachmentObjects.AttachmentsDeleteFileData With {.DocID = "999999"}).HadDBError)
+        Assert.True(ServiceProxy.UpdateDescCommand(New AttachmentObjects.AttachmentsUpdateDescData With {.DocID = "999999", .Description = "x"}).HadDBError)
+    End Sub
+
+    <Fact>
+    Public Sub GridOutputWritesTheRowsUnderTheirHeaders()
+        Ui.Run(
+            Sub(ui)
+                Dim form = OpenViewFiles(NewKey())
+                For Each name In {"One", "Two", "Three"}
+                    AttachReference(ui, form, "https://example.com/" & name, name)
+                Next
+                form.tsbPrintGrid.PerformClick()
+                Ui.Pump()
+                Dim saved As String = ui.Messages.Last().Replace("The grid was saved to ", "")
+                Dim lines() As String = File.ReadAllLines(saved)
+                Assert.Equal(4, lines.Length)
+                Assert.StartsWith("Doc Type" & vbTab & "Doc ID" & vbTab & "Doc Date" & vbTab & "Description", lines(0))
+                Assert.Equal({"One", "Two", "Three"}, lines.Skip(1).Select(Function(l) l.Split(ControlChars.Tab)(3)))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub UploadDialogOpensAtTheSizeItWasClosedAtInAnEarlierRun()
+        Ui.Run(
+            Sub(ui)
+                Dim first As New frmUploadFile("001", "24", AppID.Accounts_Payable, DocType.Requisition, NewKey(), True)
+                first.Show()
+                first.Size = New Drawing.Size(800, 400)
+                first.Close()
+                Dim main = OpenViewFiles(NewKey())
+                main.Close()
+                ' A new run reads the settings file again.
+                GetType(LorroZo.TELTANORNetBase.QSSXDSProxy).GetField("_settings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+                Dim second As New frmUploadFile("001", "24", AppID.Accounts_Payable, DocType.Requisition, NewKey(), True)
+                second.Show()
+                Assert.Equal(New Drawing.Size(800, 400), second.Size)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StartWithAnIndexOpensThatAttachmentWithoutTheWindow()
+        Dim key As String = NewKey()
+        Ui.Run(
+            Sub(ui)
+                Dim form = OpenViewFiles(key)
+                AttachFile(ui, form, TestFile("first.txt", Encoding.ASCII.GetBytes("first")))
+                AttachFile(ui, form, TestFile("second.txt", Encoding.ASCII.GetBytes("second")))
+            End Sub)
+        Dim docID As String = ServiceProxy.SendLookupCommand(New AttachmentObjects.AttachmentLookupData With {.District = "001", .Key = key, .AppID = "APY", .DocumentType = "REQ"}).Attachment_DataSet.Tables(0).Rows(1)("gDocID").ToString()
+        Dim program As Process = Process.Start(New ProcessStartInfo("mono", "LorroZoWCFServicesServices.exe " & CInt(AppID.Accounts_Payable) & "." & CInt(DocType.Requisition) & "." & key & ".001.24.APPAY.1") With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory})
+        Assert.True(program.WaitForExit(60000))
+        Dim copy As String = Path.Combine(TELTANORGlobal.TELTANORPathDataQCCUser, "temp", docID & ".TXT")
+        Assert.Equal("second", File.ReadAllText(copy))
+        Assert.Contains(copy, File.ReadAllLines(ControlCenterFixture.OpenedList))
     End Sub
 
 End Class

@@ -128,7 +128,7 @@ Public Class Ui
                 CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = FileToChoose
                 FileToChoose = Nothing
                 Later(Sub() Invoke(dialog, "OnClickOpenSaveButton", dialog, EventArgs.Empty))
-            ElseIf f.Modal AndAlso OnDialog IsNot Nothing Then
+            ElseIf f.Modal AndAlso f.Enabled AndAlso OnDialog IsNot Nothing Then
                 _handled.Add(f)
                 Dim handler As Action(Of Form) = OnDialog
                 Later(Sub() handler(f))
@@ -172,6 +172,18 @@ Public Class Ui
             type = type.BaseType
         Loop
         Return type.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    ''' <summary>The text of the next message box, once it has been answered.</summary>
+    Public Function NextMessage(ByVal click As Action) As String
+        Dim count As Integer = Messages.Count
+        click()
+        Dim until As Date = Now.AddSeconds(20)
+        Do While Messages.Count = count AndAlso Now < until
+            Pump(50)
+        Loop
+        Pump()
+        Return If(Messages.Count > count, Messages(count), "(no message)")
     End Function
 
     ''' <summary>Lets the forms run for a moment.</summary>
