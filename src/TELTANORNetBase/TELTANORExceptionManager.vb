@@ -41,9 +41,13 @@ Namespace Global.LorroZo.TELTANORNetBase
         ''' the SMTP settings of App.config.
         ''' </summary>
         Public Shared Sub EmailException(ByVal ex As Exception)
+            Dim section = CType(ConfigurationManager.GetSection("system.net/mailSettings/smtp"), Net.Configuration.SmtpSection)
             Using client As New SmtpClient
-                If client.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory Then IO.Directory.CreateDirectory(client.PickupDirectoryLocation)
-                Dim section = CType(ConfigurationManager.GetSection("system.net/mailSettings/smtp"), Net.Configuration.SmtpSection)
+                If section.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory Then
+                    client.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory
+                    client.PickupDirectoryLocation = section.SpecifiedPickupDirectory.PickupDirectoryLocation
+                    IO.Directory.CreateDirectory(client.PickupDirectoryLocation)
+                End If
                 Using mail As New MailMessage(section.From, ConfigurationManager.AppSettings("ExceptionEmailTo"))
                     mail.Subject = "Exception in " & GetType(TELTANORExceptionManager).Assembly.GetName().Name & " on " & Environment.MachineName & ": " & ex.GetType().Name
                     mail.Body = "User: " & Environment.UserName & vbCrLf & "Time: " & Now.ToString() & vbCrLf & vbCrLf & GetExceptionDetail(ex)
