@@ -28,6 +28,17 @@ setup_environment() {
     mkdir -p "$APPDATA"
 }
 
+# Print this Form prints on the default printer; here that is a CUPS queue that writes PDF files
+# (Debian's cups-pdf) into ~/PDF.
+setup_printer() {
+    command -v cupsd > /dev/null || return 0
+    pgrep -x cupsd > /dev/null || cupsd
+    if ! lpstat -p PDF > /dev/null 2>&1; then
+        lpadmin -p PDF -E -v cups-pdf:/ -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd 2> /dev/null
+        lpadmin -d PDF
+    fi
+}
+
 # The program exits when no process is named qsscontrolcenter: the stand-in runs in a copy of
 # mono of that name.
 start_control_center() {
@@ -49,6 +60,7 @@ case "${1:-}" in
     test)
         build tests/AttachmentsManager.Tests.vbproj "$TESTS_OUT"
         setup_environment
+        setup_printer
         status=0
         rm -f "$TESTS_OUT/results.xml"
         mono --debug "$(find ~/.nuget/packages/xunit.runner.console -name xunit.console.exe -path '*net48*' | head -1)" \
@@ -61,6 +73,7 @@ case "${1:-}" in
     start)
         build stubs/QssControlCenter/QssControlCenter.vbproj "$PROGRAM_OUT"
         setup_environment
+        setup_printer
         start_control_center
         cd "$PROGRAM_OUT"
         exec mono LorroZoWCFServicesServices.exe "${@:2}"

@@ -281,4 +281,21 @@ Public Class JobTests
         Assert.Contains(copy, File.ReadAllLines(ControlCenterFixture.OpenedList))
     End Sub
 
+    <Fact>
+    Public Sub PrintThisFormPrintsAnImageOfTheWindow()
+        Dim printed As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim before = If(Directory.Exists(printed), Directory.GetFiles(printed), {})
+        Ui.Run(
+            Sub(ui)
+                Dim form = OpenViewFiles(NewKey())
+                form.tsbPrintForm.PerformClick()
+            End Sub)
+        Dim until As Date = Now.AddSeconds(30)
+        Do While Not (Directory.Exists(printed) AndAlso Directory.GetFiles(printed).Except(before).Any()) AndAlso Now < until
+            Threading.Thread.Sleep(500)
+        Loop
+        Dim page As String = Directory.GetFiles(printed).Except(before).Single()
+        Assert.StartsWith("%PDF", File.ReadAllText(page).Substring(0, 4))
+    End Sub
+
 End Class

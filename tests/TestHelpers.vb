@@ -43,6 +43,7 @@ Public Class ControlCenterFixture
             Path.Combine(WorkFolder, "user"), Path.Combine(Root, "tests", "usersec.txt"), Path.Combine(Root, "stubs", "QssControlCenter", "districts.txt"))
         Dim center As Process = Process.Start(New ProcessStartInfo(monoBinary, args) With {.UseShellExecute = False})
         For attempt As Integer = 1 To 100
+            If center.HasExited Then Throw New InvalidOperationException("The control center stand-in stopped: is another one running?")
             Try
                 Using client As New TcpClient("127.0.0.1", 8733)
                     Return center
@@ -103,6 +104,9 @@ Public Class Ui
         thread.SetApartmentState(ApartmentState.STA)
         thread.Start()
         If Not thread.Join(120000) Then Throw New TimeoutException("The test's forms did not finish.")
+        ' The dialogs that the program leaves to the collector are finalized while the display is there.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
