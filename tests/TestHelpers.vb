@@ -99,14 +99,15 @@ Public Class Ui
                     For Each f In Application.OpenForms.Cast(Of Form).ToList()
                         f.Close()
                     Next
+                    ' The dialogs that the program leaves to the collector go while the display is there.
+                    For Each f In ui._handled
+                        f.Dispose()
+                    Next
                 End Try
             End Sub)
         thread.SetApartmentState(ApartmentState.STA)
         thread.Start()
         If Not thread.Join(120000) Then Throw New TimeoutException("The test's forms did not finish.")
-        ' The dialogs that the program leaves to the collector are finalized while the display is there.
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
