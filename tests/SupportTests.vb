@@ -78,7 +78,7 @@ Public Class SupportTests
         Directory.CreateDirectory(Path.GetDirectoryName(host))
         File.Copy("/usr/bin/mono-sgen", host, True)
         Process.Start("chmod", "+x " & host).WaitForExit()
-        Dim center As Process = Process.Start(New ProcessStartInfo(host, """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "QssControlCenter.exe") & """ --address net.tcp://localhost:8744/AttachService") With {.UseShellExecute = False})
+        Dim center As Process = Process.Start(New ProcessStartInfo(host, """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "QssControlCenter.exe") & """ --address net.tcp://localhost:8744/AttachService --data """ & Path.Combine(ControlCenterFixture.WorkFolder, "data2") & """") With {.UseShellExecute = False})
         Dim folder As String = Path.Combine(Environment.GetEnvironmentVariable("APPDATA"), "teltanor", "log")
         Directory.CreateDirectory(folder)
         File.WriteAllText(Path.Combine(folder, "LOGGINGON.txt"), "")
