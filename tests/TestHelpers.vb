@@ -173,10 +173,12 @@ Public Class Ui
 
     Public Shared Function Invoke(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
         Dim type As Type = target.GetType()
-        Do While type.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance) Is Nothing
+        Dim method As MethodInfo = type.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        Do While method Is Nothing
             type = type.BaseType
+            method = type.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance)
         Loop
-        Return type.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+        Return method.Invoke(target, args)
     End Function
 
     ''' <summary>The text of the next message box, once it has been answered.</summary>

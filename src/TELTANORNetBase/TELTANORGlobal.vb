@@ -24,6 +24,15 @@ Namespace Global.LorroZo.TELTANORNetBase
         ''' placeholder icon.
         ''' </summary>
         Public Function GetTELTANORIcon(ByVal iconName As String) As Icon
+            Return New Icon(New MemoryStream(_blankIcon))
+        End Function
+
+        Private ReadOnly _blankIcon As Byte() = BlankIconFile()
+
+        ''' <summary>
+        ''' An .ico file of one transparent 16 x 16 image.
+        ''' </summary>
+        Private Function BlankIconFile() As Byte()
             Const SIDE As Integer = 16
             Using ms As New MemoryStream, w As New BinaryWriter(ms)
                 Dim pixelBytes As Integer = SIDE * SIDE * 4, maskBytes As Integer = SIDE * 4
@@ -37,8 +46,7 @@ Namespace Global.LorroZo.TELTANORNetBase
                 w.Write(New Byte(pixelBytes - 1) {})
                 w.Write(Enumerable.Repeat(CByte(255), maskBytes).ToArray())
                 w.Flush()
-                ms.Position = 0
-                Return New Icon(ms)
+                Return ms.ToArray()
             End Using
         End Function
 

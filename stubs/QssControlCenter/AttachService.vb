@@ -60,9 +60,21 @@ Public Class AttachService
         Return Attachments.Rows.Find(id)
     End Function
 
-    Private Shared Function NotFound(ByVal docID As String) As String
-        Return "Attachment " & Trim(docID) & " was not found."
-    End Function
+    ''' <summary>
+    ''' Makes a change to the attachment docID and keeps it; an unknown docID answers an error in
+    ''' the reply instead.
+    ''' </summary>
+    Private Shared Sub ChangeAttachment(ByVal reply As AttachmentServiceData, ByVal docID As String, ByVal change As Action(Of DataRow))
+        SyncLock _storeLock
+            Dim row As DataRow = FindAttachment(docID)
+            If row Is Nothing Then
+                reply.DBErrorMessage = "Attachment " & Trim(docID) & " was not found."
+                Exit Sub
+            End If
+            change(row)
+            SaveIndex()
+        End SyncLock
+    End Sub
 
     Private Shared Function IsSuperUser() As Boolean
         Dim record As String = Nothing
@@ -128,20 +140,15 @@ Public Class AttachService
     End Function
 
     Public Function RetrieveFileCommand(ByVal data As AttachmentsRetrieveFileData) As AttachmentsRetrieveFileData Implements Contract.IAttachService.RetrieveFileCommand
-        SyncLock _storeLock
-            Dim row As DataRow = FindAttachment(data.DocID)
-            If row Is Nothing Then
-                data.DBErrorMessage = NotFound(data.DocID)
-                Return data
-            End If
-            data.FileType = row("FileType")
-            data.FileAsString = File.ReadAllText(ContentFile(row("DocID")), Encoding.UTF8)
-            row("TimesViewed") += 1
-            row("LastUser") = Environment.UserName
-            row("LastUserDate") = Now.ToString("MM/dd/yyyy")
-            row("LastUserTime") = Now.ToString("HH:mm")
-            SaveIndex()
-        End SyncLock
+        ChangeAttachment(data, data.DocID,
+            Sub(row)
+                data.FileType = row("FileType")
+                data.FileAsString = File.ReadAllText(ContentFile(row("DocID")), Encoding.UTF8)
+                row("TimesViewed") += 1
+                row("LastUser") = Environment.UserName
+                row("LastUserDate") = Now.ToString("MM/dd/yyyy")
+                row("LastUserTime") = Now.ToString("HH:mm")
+            End Sub)
         Return data
     End Function
 
@@ -194,48 +201,30 @@ Public Class AttachService
     End Function
 
     Public Function DeleteFileCommand(ByVal data As AttachmentsDeleteFileData) As AttachmentsDeleteFileData Implements Contract.IAttachService.DeleteFileCommand
-        SyncLock _storeLock
-            Dim row As DataRow = FindAttachment(data.DocID)
-            If row Is Nothing Then
-                data.DBErrorMessage = NotFound(data.DocID)
-                Return data
-            End If
-            If data.PermanentlyDelete Then
-                File.Delete(ContentFile(row("DocID")))
-                row.Delete()
-            Else
-                row("Deleted") = If(data.UnDelete, "", "Y")
-            End If
-            Attachments.AcceptChanges()
-            SaveIndex()
-        End SyncLock
+        ChangeAttachment(data, data.DocID,
+            Sub(row)
+                If data.PermanentlyDelete Then
+                    File.Delete(ContentFile(row("DocID")))
+                    row.Delete()
+                    Attachments.AcceptChanges()
+                Else
+                    row("Deleted") = If(data.UnDelete, "", "Y")
+                End If
+            End Sub)
         Return data
     End Function
 
     Public Function UpdateURLCommand(ByVal data As AttachmentsUpdateURLData) As AttachmentsUpdateURLData Implements Contract.IAttachService.UpdateURLCommand
-        SyncLock _storeLock
-            Dim row As DataRow = FindAttachment(data.DocID)
-            If row Is Nothing Then
-                data.DBErrorMessage = NotFound(data.DocID)
-                Return data
-            End If
-            File.WriteAllText(ContentFile(row("DocID")), data.Path, Encoding.UTF8)
-            row("Description") = data.Desc
-            SaveIndex()
-        End SyncLock
+        ChangeAttachment(data, data.DocID,
+            Sub(row)
+                File.WriteAllText(ContentFile(row("DocID")), data.Path, Encoding.UTF8)
+                row("Description") = data.Desc
+            End Sub)
         Return data
     End Function
 
     Public Function UpdateDescCommand(ByVal data As AttachmentsUpdateDescData) As AttachmentsUpdateDescData Implements Contract.IAttachService.UpdateDescCommand
-        SyncLock _storeLock
-            Dim row As DataRow = FindAttachment(data.DocID)
-            If row Is Nothing Then
-                data.DBErrorMessage = NotFound(data.DocID)
-                Return data
-            End If
-            row("Description") = data.Description
-            SaveIndex()
-        End SyncLock
+        ChangeAttachment(data, data.DocID, Sub(row) row("Description") = data.Description)
         Return data
     End Function
 #End Region
