@@ -191,7 +191,7 @@ Public Class Entrypoint
                             Dim linkUri As Uri = Nothing
                             If Uri.TryCreate(url, UriKind.Absolute, linkUri) AndAlso
                                (linkUri.Scheme = Uri.UriSchemeHttp OrElse linkUri.Scheme = Uri.UriSchemeHttps) Then
-                                System.Diagnostics.Process.Start(linkUri.AbsoluteUri)
+                                ShellExecuteA(IntPtr.Zero, "open", linkUri.AbsoluteUri, "", "", SW_SHOWNORMAL)
                             Else
                                 MsgBox("The link is not a valid web address: " & url, , "Attachments")
                             End If

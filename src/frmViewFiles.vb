@@ -436,10 +436,10 @@ Public Class frmViewFiles
                     If RetrieveFile(False) Then
                         Try
                             Dim carray As String = _holdRetrieveFileData.FileAsString.Trim
-                            ' Only absolute http and https addresses are passed to Process.Start.
+                            ' Only absolute http and https addresses are passed to ShellExecuteA.
                             ' Any other text is shown in a message and nothing is launched.
                             If IsWebAddress(carray) Then
-                                System.Diagnostics.Process.Start(carray)
+                                ShellExecuteA(Me.Handle, "open", carray, "", "", SW_SHOWNORMAL)
                             Else
                                 MsgBox("The attachment reference is not a web address (" + carray + ")", , "Attachments")
                             End If
@@ -582,7 +582,7 @@ Public Class frmViewFiles
                             Try
                                 Dim carray As String = _holdRetrieveFileData.FileAsString.Trim
                                 If IsWebAddress(carray) Then
-                                    System.Diagnostics.Process.Start(carray)
+                                    ShellExecuteA(Me.Handle, "open", carray, "", "", SW_SHOWNORMAL)
                                 Else
                                     MsgBox("The attachment reference is not a web address (" + carray + ")", , "Attachments")
                                 End If

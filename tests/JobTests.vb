@@ -76,6 +76,12 @@ Public Class JobTests
                 Assert.Equal({"Quote"}, Column(form, 4))
                 Assert.Equal({"URL"}, Column(form, 5))
                 Assert.Equal({"REQ"}, Column(form, 0))
+                ' View Attachment hands the address to the desktop's opener, with no message.
+                Dim messages As Integer = ui.Messages.Count
+                form.tsbDisplayFile.PerformClick()
+                Ui.Pump(1000)
+                Assert.Contains("https://example.com/quote", File.ReadAllLines(ControlCenterFixture.OpenedList))
+                Assert.Equal(messages, ui.Messages.Count)
                 ' A second window on the same key lists what the first one attached.
                 Assert.Equal({"Quote"}, Column(OpenViewFiles(key), 4))
             End Sub)
@@ -272,13 +278,17 @@ Public Class JobTests
                 Dim form = OpenViewFiles(key)
                 AttachFile(ui, form, TestFile("first.txt", Encoding.ASCII.GetBytes("first")))
                 AttachFile(ui, form, TestFile("second.txt", Encoding.ASCII.GetBytes("second")))
+                AttachReference(ui, form, "https://example.com/third", "Third")
             End Sub)
         Dim docID As String = ServiceProxy.SendLookupCommand(New AttachmentObjects.AttachmentLookupData With {.District = "001", .Key = key, .AppID = "APY", .DocumentType = "REQ"}).Attachment_DataSet.Tables(0).Rows(1)("gDocID").ToString()
-        Dim program As Process = Process.Start(New ProcessStartInfo("mono", "LorroZoWCFServicesServices.exe " & CInt(AppID.Accounts_Payable) & "." & CInt(DocType.Requisition) & "." & key & ".001.24.APPAY.1") With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory})
-        Assert.True(program.WaitForExit(60000))
+        For Each index As Integer In {1, 2}
+            Dim program As Process = Process.Start(New ProcessStartInfo("mono", "LorroZoWCFServicesServices.exe " & CInt(AppID.Accounts_Payable) & "." & CInt(DocType.Requisition) & "." & key & ".001.24.APPAY." & index) With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory})
+            Assert.True(program.WaitForExit(60000))
+        Next
         Dim copy As String = Path.Combine(TELTANORGlobal.TELTANORPathDataQCCUser, "temp", docID & ".TXT")
         Assert.Equal("second", File.ReadAllText(copy))
         Assert.Contains(copy, File.ReadAllLines(ControlCenterFixture.OpenedList))
+        Assert.Contains("https://example.com/third", File.ReadAllLines(ControlCenterFixture.OpenedList))
     End Sub
 
     <Fact>
