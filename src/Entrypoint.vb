@@ -155,7 +155,7 @@ Public Class Entrypoint
                     End If
                 End If
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "Attachment error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         Catch except As Exception
 
@@ -247,6 +247,7 @@ Public Class Entrypoint
                     vReturn = True
                 Catch except As Exception
                     vReturn = False
+                    MsgBox(except.Message, , "Attachments")
                 End Try
                 Try
                     If vReturn Then

@@ -160,6 +160,7 @@ Public Class frmUploadChgDesc
                 Exit Sub
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Change Description")
         Finally
             ' ensure form is enabled
             Me.Enabled = True

@@ -450,7 +450,7 @@ Partial Public Class frmUploadFile
 
                 If .ShowDialog = Windows.Forms.DialogResult.OK Then
 
-                    Dim hStream As Stream = .OpenFile
+                    Using hStream As Stream = .OpenFile
                     ' The limit is chosen by application, then by the selected document type code.
                     ' A code with no Case here is uploaded with no size check. Exit Try skips the
                     ' read below, so an oversized file is never held.
@@ -617,7 +617,7 @@ Partial Public Class frmUploadFile
                             End Select
                         Case IAttachService.AttachmentAppID.mHR
                             Select Case cboDocType.SelectedValue.ToString.Trim
-                                Case "HR"
+                                Case "001001", "001002", "001003"
                                     If ZalnoLor.UserSecurityManager.USERSEC_ATTFS.HRFileSizeLimited AndAlso hStream.Length > ZalnoLor.UserSecurityManager.USERSEC_ATTFS.HRFileSize Then
                                         MsgBox("The file length exceeds the maximum allowed size.", vbOKOnly, "Upload Attachment")
                                         Exit Try
@@ -653,6 +653,7 @@ Partial Public Class frmUploadFile
                     Dim hFileNamePtr As Integer = hFileName.LastIndexOf("\") + 1
                     Dim hFileNameTrunc As String = Mid$(hFileName, hFileNamePtr + 1, Len(hFileName) - hFileNamePtr).Trim
                     txtDesc.Text = hFileNameTrunc
+                    End Using
 
                 End If
             End With

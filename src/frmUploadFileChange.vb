@@ -211,6 +211,7 @@ Public Class frmUploadFileChange
                     ' Filling the text boxes above raises TextChanged, which sets the dirty flag;
                     ' it is cleared here so the loaded values count as unchanged.
                     Me._booDirty = False
+                    EnableDisableFields()
                 Catch ex As Exception
                 End Try
             End If
@@ -246,8 +247,7 @@ Public Class frmUploadFileChange
                 Exit Sub
             End If
             ' The form is disabled during the service call to block a second save; Finally
-            ' re-enables it on every path, including exceptions, which are dropped without a
-            ' message.
+            ' re-enables it on every path, including exceptions, whose message is shown.
             Me.Enabled = False
             _holdUpdateURLData = New AttachmentsUpdateURLData
             With _holdUpdateURLData
@@ -266,6 +266,7 @@ Public Class frmUploadFileChange
                 Me.Enabled = True
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Change Attachment")
         Finally
             Me.Enabled = True
         End Try

@@ -252,10 +252,14 @@ Public Class frmViewFiles
     End Sub
 
     Private Sub tsbDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbDelete.Click, mnuDelete.Click
-        ' The form stays disabled while the delete and the refresh that follows it run.
+        ' The form stays disabled while the delete and the refresh that follows it run, and is
+        ' enabled again whatever they throw.
         Me.Enabled = False
-        DeleteSelectedFile()
-        Me.Enabled = True
+        Try
+            DeleteSelectedFile()
+        Finally
+            Me.Enabled = True
+        End Try
 
     End Sub
 
@@ -517,12 +521,12 @@ Public Class frmViewFiles
                     sw.Write(_holdRetrieveFileData.FileAsString)
 
                     ' Close flushes the content to disk. An exception before this point leaves
-                    ' retVal False, and nothing is opened.
+                    ' retVal False, its message is shown, and nothing is opened.
                     sw.Close()
                     retVal = True
                 Catch ex As Exception
                     retVal = False
-                    'do nothing
+                    MsgBox(ex.Message, , "Attachments")
                 End Try
 
                 Try
@@ -646,7 +650,7 @@ Public Class frmViewFiles
                         retVal = True
                     Catch ex As Exception
                         retVal = False
-                        'do nothing
+                        MsgBox(ex.Message, , "Attachments")
                     End Try
 
                     Try
@@ -2591,8 +2595,8 @@ Public Class frmViewFiles
         Return _holdLookupData.HadDBError
     End Function
     ''' <summary>
-    ''' Returns True on success. The status line is cleared at the end on both the success and the
-    ''' error path.
+    ''' Returns True on success. The status line is cleared on success and keeps the service's
+    ''' error text on failure.
     ''' </summary>
     Private Function RetrieveFile(ByVal DisplayProgress As Boolean) As Boolean
 
@@ -2605,8 +2609,9 @@ Public Class frmViewFiles
         _holdRetrieveFileData = ServiceProxy.RetrieveFileCommand(_holdRetrieveFileData)
         If _holdRetrieveFileData.HadDBError = True Then
             DisplayStatus(_holdRetrieveFileData.DBErrorMessage)
+        Else
+            DisplayStatus("")
         End If
-        DisplayStatus("")
         Return Not _holdRetrieveFileData.HadDBError
     End Function
     ''' <summary>

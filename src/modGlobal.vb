@@ -50,18 +50,18 @@ Public Module modGlobal
     End Function
 
     ''' <summary>
-    ''' Dividing by 1000 and by 60 rounds to the nearest whole number when assigned, with halves
-    ''' going to even, rather than truncating. For example, 150000 ms is 150 s, which gives "2
-    ''' min(s) 30 sec(s)". Minutes appear only above 60 seconds, so 60000 ms shows "60 sec(s)".
+    ''' Whole seconds and whole minutes, the remainders dropped. For example, 150000 ms is 150 s,
+    ''' which gives "2 min(s) 30 sec(s)", and 90000 ms gives "1 min(s) 30 sec(s)". Minutes appear
+    ''' only above 60 seconds, so 60000 ms shows "60 sec(s)".
     ''' </summary>
     Public Function GetTimeElapsedFromMilliSeconds(ms As Long) As String
         On Error Resume Next
         GetTimeElapsedFromMilliSeconds = ms.ToString() & " ms"
 
-        Dim sec As Long = ms / 1000
+        Dim sec As Long = ms \ 1000
         Dim min As Integer = Nothing
         If sec > 60 Then
-            min = sec / 60
+            min = sec \ 60
             sec = sec Mod 60
         End If
 
@@ -202,7 +202,7 @@ Public Module modGlobal
     ''' Returns 10 spaces for 12/31/1899, keeping the same width as "MM/dd/yyyy".
     ''' </summary>
     Friend Function getMMDDYYYYDateFromDate(ByVal theDate As Date) As String
-        If theDate.CompareTo(CDate("12/31/1899")) = 0 Then
+        If theDate.CompareTo(#12/31/1899#) = 0 Then
             getMMDDYYYYDateFromDate = Space(10)
         Else
             getMMDDYYYYDateFromDate = theDate.ToString("MM/dd/yyyy")

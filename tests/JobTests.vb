@@ -131,6 +131,15 @@ Public Class JobTests
                 form.tsbImport.PerformClick()
                 Ui.Pump()
                 Assert.Equal("The file length exceeds the maximum allowed size.", ui.Messages.Last())
+                ' New positions (HR) may take 1 KB too.
+                CurrentAppId = AppID.mHR
+                Try
+                    Dim positions = OpenViewFiles(NewKey(), DocType.mHR_NewPosition)
+                    ui.FileToChoose = TestFile("big.pdf", AllBytes(2000))
+                    Assert.Equal("The file length exceeds the maximum allowed size.", ui.NextMessage(Sub() positions.tsbImport.PerformClick()))
+                Finally
+                    CurrentAppId = AppID.Accounts_Payable
+                End Try
                 ui.OnDialog =
                     Sub(dialog)
                         Dim upload = CType(dialog, frmUploadFile)
@@ -185,6 +194,21 @@ Public Class JobTests
                 Assert.Equal({"Renamed"}, Column(form, 4))
                 form.tsbRefresh.PerformClick()
                 Assert.Equal({"Renamed"}, Column(form, 4))
+
+                ' A save that cannot reach the service says so, and the dialog stays open.
+                Dim count As Integer = ui.Messages.Count
+                ui.OnDialog =
+                    Sub(dialog)
+                        Dim change = CType(dialog, frmUploadChgDesc)
+                        change.txtDesc.Text = "Unsaved"
+                        ControlCenterFixture.WhileStopped(Sub() change.tsbSave.PerformClick())
+                        Assert.True(change.Visible)
+                        change.Close()
+                    End Sub
+                form.tsbChangeDesc.PerformClick()
+                Ui.Pump()
+                Assert.Equal(count + 1, ui.Messages.Count)
+                Assert.Equal({"Renamed"}, Column(form, 4))
             End Sub)
     End Sub
 
@@ -195,6 +219,9 @@ Public Class JobTests
                 Dim form = OpenViewFiles(NewKey())
                 AttachReference(ui, form, "https://example.com/a", "A")
                 Assert.True(form.grdMain.Columns("Deleted").Visible)
+                ' A delete that cannot reach the service leaves the window usable.
+                ControlCenterFixture.WhileStopped(Sub() Assert.ThrowsAny(Of Exception)(Sub() form.tsbDelete.PerformClick()))
+                Assert.True(form.Enabled)
                 form.tsbDelete.PerformClick()
                 Assert.Equal({"Y"}, Column(form, 12))
                 form.tsbUnDelete.PerformClick()

@@ -47,10 +47,19 @@ Public Class RulesTests
     End Sub
 
     <Fact>
-    Public Sub TwoDigitYearsGainTheirCenturyAndFourDigitYearsStay()
+    Public Sub YearsDatesAndElapsedTimesAreWrittenTheSameWayInEveryCulture()
         Assert.Equal("2024", getFullYear("24"))
         Assert.Equal("1987", getFullYear("87"))
         Assert.Equal("2024", getFullYear("2024"))
+        Assert.Equal("1 min(s) 30 sec(s)", GetTimeElapsedFromMilliSeconds(90000))
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Assert.Equal("12/30/2024", getMMDDYYYYDateFromDate(#12/30/2024#))
+            Assert.Equal(Space(10), getMMDDYYYYDateFromDate(#12/31/1899#))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>

@@ -13,7 +13,7 @@ Public Class ControlCenterFixture
     Public Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
     Public Shared ReadOnly WorkFolder As String = Path.Combine(Path.GetTempPath(), "attachments-tests-" & Process.GetCurrentProcess().Id)
     Public Shared ReadOnly OpenedList As String = Path.Combine(WorkFolder, "opened.txt")
-    Private ReadOnly _center As Process
+    Private Shared _center As Process
 
     Public Sub New()
         Directory.CreateDirectory(WorkFolder)
@@ -54,6 +54,19 @@ Public Class ControlCenterFixture
         Next
         Throw New InvalidOperationException("The control center stand-in did not start.")
     End Function
+
+    ''' <summary>Runs the action while the control center is stopped, as in a connection failure, and starts it again.</summary>
+    Public Shared Sub WhileStopped(ByVal action As Action)
+        _center.Kill()
+        _center.WaitForExit()
+        Try
+            action()
+        Finally
+            ' The program's channel went with the stopped control center.
+            ServiceProxy.DisconnectService()
+            _center = StartControlCenter("mono")
+        End Try
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         ServiceProxy.DisconnectService()
