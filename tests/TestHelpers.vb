@@ -57,13 +57,13 @@ Public Class ControlCenterFixture
 
     ''' <summary>Runs the action while the control center is stopped, as in a connection failure, and starts it again.</summary>
     Public Shared Sub WhileStopped(ByVal action As Action)
+        ' The program's next call then finds nothing to connect to.
+        ServiceProxy.DisconnectService()
         _center.Kill()
         _center.WaitForExit()
         Try
             action()
         Finally
-            ' The program's channel went with the stopped control center.
-            ServiceProxy.DisconnectService()
             _center = StartControlCenter("mono")
         End Try
     End Sub
