@@ -30,7 +30,7 @@ Public Class Entrypoint
 
             TELTANORExceptionManager.LogException(ex, False)
 
-            If MsgBox(smessage, CType(MsgBoxStyle.Critical + MsgBoxStyle.YesNo, MsgBoxStyle)) = MsgBoxResult.Yes Then
+            If MsgBox(smessage, MsgBoxStyle.Critical + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 TELTANORExceptionManager.EmailException(ex)
                 If MsgBox("Would you like to see the exception information?", MsgBoxStyle.Information + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     MsgBox("Exception Information:" & vbNewLine & vbNewLine & exMessage & vbNewLine, MsgBoxStyle.Information)
@@ -54,7 +54,7 @@ Public Class Entrypoint
 
             TELTANORExceptionManager.LogException(ex, False)
 
-            If MsgBox(smessage, CType(MsgBoxStyle.Critical + MsgBoxStyle.YesNo, MsgBoxStyle)) = MsgBoxResult.Yes Then
+            If MsgBox(smessage, MsgBoxStyle.Critical + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 TELTANORExceptionManager.EmailException(ex)
                 If MsgBox("Would you like to see the exception information?", MsgBoxStyle.Information + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     MsgBox("Exception Information:" & vbNewLine & vbNewLine & exMessage & vbNewLine, MsgBoxStyle.Information)

@@ -636,7 +636,6 @@ Partial Public Class frmUploadFile
                     _holdFileString = ByteArrayToString(hBinFile)
 
                     Dim hFileName As String
-                    hFileName = ""
                     hFileName = .FileName
                     lblFileName.Text = .FileName
                     ' LastIndexOf is zero-based and Mid$ is one-based, hence the +1. For
