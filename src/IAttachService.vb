@@ -20,18 +20,12 @@ Public Interface IAttachService
         Benefits = 8
 
         mAcctsPayable = Accounts_Payable
-        PurchaseOrder = Accounts_Payable
         mAcctsRec = Vendors
-        RoomProcessing = Vendors
         mFA = G_LedgerFAA
-        FixedAssets = G_LedgerFAA
         mInv = G_LedgerSTARS
-        Treasurer = G_LedgerSTARS
         mGL = GeneralLedger
         mPayroll = Payroll
-        Tax = Payroll
         mHR = Benefits
-        HumanResources = Benefits
     End Enum
 
     Enum AttachmentDocType
@@ -70,67 +64,42 @@ Public Interface IAttachService
         CashFlow = 32
         BalanceSheet = 33
 
-        ' Accounts payable (frmUploadFile and frmViewFiles)
+        ' Accounts payable
         mAcctsPayable_OnlyRequisitions = Requisition
         mAcctsPayable_OnlyVouchers = PO
-        DoingBusinessAs = PO
         mAcctsPayable_OnlyVendors = Payment
-        PurchaseOrder = Payment
         mAcctsPayable_OnlyCreditMemo = ChangeOrder
-        ContractMaintenance = ChangeOrder
         mAcctsPayable_OnlyLiabilities = LegalBid
-        LiabilityBuilder = LegalBid
         mAcctsPayable_OnlyPayablesPayments = Clearances
-        CheckList = Clearances
         mAcctsPayable_OnlyPayVouchers = Voucher
-        PaymentVoucher = Voucher
         mAcctsPayable_OnlyRevolvingCash = Receiving_Damage
-        ReceiptControl = Receiving_Damage
         mAcctsPayable_OnlySetupPayables = Error_Payment
-        ElectronicPayroll = Error_Payment
         mAcctsPayable_OnlyTravClaims = Time_Cards
-        TableCleanup = Time_Cards
         mAcctsPayable_OnlyAPBatch = BudgetAmendment
-        BiddingModule = BudgetAmendment
         ' Accounts receivable
         mAcctsRec_OnlyContracts = Contract
-        ' Inventory (Treasurer in frmViewFiles)
+        ' Inventory
         mInv_OnlyAdjustment = SaleAmendment
-        SA = SaleAmendment
         mInv_OnlyBackIssue = BudgetInvoice
-        BankImport = BudgetInvoice
         mInv_OnlyBackOrder = BudgetOrder
-        BondOrder = BudgetOrder
         mInv_OnlyCancelledIssue = CashInvoice
-        CreditCardImport = CashInvoice
         mInv_OnlyCredit = CreditMemo
-        CashRec = CreditMemo
         mInv_OnlyIssue = Invoice
-        InvestmentStmt = Invoice
         mInv_OnlySales = SalesOrder
-        SaleOrder = SalesOrder
         mInv_OnlyReceipts = SalesReturn
-        SpecialReceipt = SalesReturn
         mInv_OnlyStockItem = Stock
-        StudentKit = Stock
         ' General ledger
         mGL_OnlyDepositCash = Deposit
-        DC = Deposit
         mGL_OnlyJournalEntries = JournalEntry
         mGL_OnlyCashXFers_TF = FixedAssets
-        TransferFunds = FixedAssets
         mGL_OnlyCashXFers_TV = TimeCard
-        TransferVoucher = TimeCard
-        ' Payroll (Tax in frmViewFiles)
-        TaxProperty = Paycheck
-        TaxQuote = GLQuery
+        ' Payroll
+        mPayroll_OnlyTransfers = Paycheck
+        mPayroll_OnlyTransfersXFund = GLQuery
         ' Human resources
         mHR_NewPosition = ExpOfRev
-        EmployeeMaster = ExpOfRev
         mHR_Replacement = CashFlow
-        PositionControl = CashFlow
         mHR_ExtraTime = BalanceSheet
-        AbsenceMaintenance = BalanceSheet
     End Enum
 
     Enum ServerType

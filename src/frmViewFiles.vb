@@ -166,18 +166,18 @@ Public Class frmViewFiles
             Me.Cursor = Cursors.WaitCursor
 
             Dim docType, desc As String
-            Dim frm2 As frmUploadChgDesc
+            Dim frm As frmUploadChgDesc
 
             ' The values come from columns 1 and 4 of the current row. With no rows this throws,
             ' and the outer Catch skips the dialog.
             docType = grdMain.GetCellValue(1, grdMain.GetCurrentRow()).ToString
             desc = grdMain.GetCellValue(4, grdMain.GetCurrentRow()).ToString
-            frm2 = New frmUploadChgDesc(docType, desc, CurrentDistrict, CurrentYear, CurrentAppID)
+            frm = New frmUploadChgDesc(docType, desc, CurrentDistrict, CurrentYear, CurrentAppID)
             ' A successful change is written straight into the grid cell by DescriptionChanged,
             ' with no refetch from the service.
-            AddHandler frm2.DescriptionChanged, AddressOf Me.DescriptionChanged
+            AddHandler frm.DescriptionChanged, AddressOf Me.DescriptionChanged
             Try
-                frm2.ShowDialog(Me)
+                frm.ShowDialog(Me)
             Catch ex As Exception
                 'do nothing
             End Try
@@ -417,7 +417,6 @@ Public Class frmViewFiles
         Dim ret As MsgBoxResult
         Dim fileExt, newFile, fileIDString As String
         Dim retVal As Boolean
-        Dim SUCCEEDED As Integer
 
         ' The user data folder is refetched from the service on every call, so all temp paths
         ' below use the current value.
@@ -439,13 +438,13 @@ Public Class frmViewFiles
                     End With
                     If RetrieveFile(False) Then
                         Try
-                            Dim carray As String = _holdRetrieveFileData.FileAsString.Trim
+                            Dim address As String = _holdRetrieveFileData.FileAsString.Trim
                             ' Only absolute http and https addresses are passed to ShellExecuteA.
                             ' Any other text is shown in a message and nothing is launched.
-                            If IsWebAddress(carray) Then
-                                ShellExecuteA(Me.Handle, "open", carray, "", "", SW_SHOWNORMAL)
+                            If IsWebAddress(address) Then
+                                ShellExecuteA(Me.Handle, "open", address, "", "", SW_SHOWNORMAL)
                             Else
-                                MsgBox("The attachment reference is not a web address (" + carray + ")", , "Attachments")
+                                MsgBox("The attachment reference is not a web address (" + address + ")", , "Attachments")
                             End If
                         Catch ex As Exception
                             MsgBox(ex.Message, , "Attachments")
@@ -487,7 +486,7 @@ Public Class frmViewFiles
                         Else
                             ' Opens the file with whatever program the extension is associated
                             ' with in the shell.
-                            SUCCEEDED = ShellExecuteA(Me.Handle, "open", newFile, "", "", SW_SHOWNORMAL)
+                            ShellExecuteA(Me.Handle, "open", newFile, "", "", SW_SHOWNORMAL)
                         End If
                         Exit Sub
                     Else
@@ -541,7 +540,7 @@ Public Class frmViewFiles
                             pdfReader.MaximizeWindow = True
                             pdfReader.ShowPDFFile(_holdRetrieveFileData.GetFileName, TELTANORGlobal.TELTANORPathDataQCCUser & "\temp\", __UseQSSPDFReader)
                         Else
-                            SUCCEEDED = ShellExecuteA(Me.Handle, "open", newFileName, "", "", SW_SHOWNORMAL)
+                            ShellExecuteA(Me.Handle, "open", newFileName, "", "", SW_SHOWNORMAL)
                         End If
                     End If
                 Catch ex As Exception
@@ -562,11 +561,10 @@ Public Class frmViewFiles
         Dim ret As MsgBoxResult
         Dim fileExt, newFile, fileIDString As String
         Dim retVal As Boolean
-        Dim SUCCEEDED As Integer
 
         TELTANORGlobal.TELTANORPathDataQCCUser = ServiceProxy.GetTELTANORPathDataQCCUser
 
-        If CBool(attachmentData IsNot Nothing) Then
+        If attachmentData IsNot Nothing Then
 
             ' When HasFiles is False, or the index is at or past the row count, the call does
             ' nothing.
@@ -584,11 +582,11 @@ Public Class frmViewFiles
                         End With
                         If RetrieveFile(False) Then
                             Try
-                                Dim carray As String = _holdRetrieveFileData.FileAsString.Trim
-                                If IsWebAddress(carray) Then
-                                    ShellExecuteA(Me.Handle, "open", carray, "", "", SW_SHOWNORMAL)
+                                Dim address As String = _holdRetrieveFileData.FileAsString.Trim
+                                If IsWebAddress(address) Then
+                                    ShellExecuteA(Me.Handle, "open", address, "", "", SW_SHOWNORMAL)
                                 Else
-                                    MsgBox("The attachment reference is not a web address (" + carray + ")", , "Attachments")
+                                    MsgBox("The attachment reference is not a web address (" + address + ")", , "Attachments")
                                 End If
                             Catch ex As Exception
                                 MsgBox(ex.Message, , "Attachments")
@@ -620,7 +618,7 @@ Public Class frmViewFiles
                                 pdfReader.MaximizeWindow = True
                                 pdfReader.ShowPDFFile(fileIDString & "." & fileExt, TELTANORGlobal.TELTANORPathDataQCCUser & "\temp\", __UseQSSPDFReader)
                             Else
-                                SUCCEEDED = ShellExecuteA(Me.Handle, "open", newFile, "", "", SW_SHOWNORMAL)
+                                ShellExecuteA(Me.Handle, "open", newFile, "", "", SW_SHOWNORMAL)
                             End If
                             Exit Sub
                         Else
@@ -654,7 +652,7 @@ Public Class frmViewFiles
                     End Try
 
                     Try
-                        If CBool(retVal) = True Then
+                        If retVal = True Then
                             If CType(attachmentRow.Item("gFileType"), String).ToUpper.Trim = "PDF" Then
                                 pdfReader.FormTop = 1
                                 pdfReader.FormLeft = 1
@@ -663,7 +661,7 @@ Public Class frmViewFiles
                                 pdfReader.MaximizeWindow = True
                                 pdfReader.ShowPDFFile(_holdRetrieveFileData.GetFileName, TELTANORGlobal.TELTANORPathDataQCCUser & "\temp\", __UseQSSPDFReader)
                             Else
-                                SUCCEEDED = ShellExecuteA(Me.Handle, "open", newFileName, "", "", SW_SHOWNORMAL)
+                                ShellExecuteA(Me.Handle, "open", newFileName, "", "", SW_SHOWNORMAL)
                             End If
                         End If
                     Catch ex As Exception
@@ -783,15 +781,15 @@ Public Class frmViewFiles
             Dim hasPO As Boolean = False, hasRQ As Boolean = False
 
             Try
-                Dim carray As String, i As Integer
+                Dim docTypeCode As String, i As Integer
 
                 ' With no rows the loop body never runs, and both flags are raised as False.
                 For i = 0 To grdMain.RowCount - 1
-                    carray = grdMain.GetCellValue(0, i).ToString.Trim
+                    docTypeCode = grdMain.GetCellValue(0, i).ToString.Trim
                     ' Codes with a leading "*" count the same as the plain code. For example, rows
                     ' "REQ", "*PO" and "HR" give hasPO True and hasRQ True.
-                    If carray = "PO" Or carray = "*PO" Then hasPO = True
-                    If carray = "REQ" Or carray = "*REQ" Then hasRQ = True
+                    If docTypeCode = "PO" Or docTypeCode = "*PO" Then hasPO = True
+                    If docTypeCode = "REQ" Or docTypeCode = "*REQ" Then hasRQ = True
                 Next i
             Catch ex As Exception
                 'do nothing
@@ -1027,12 +1025,12 @@ Public Class frmViewFiles
             tsbDisplayFile.Enabled = True
         End If
 
-        ' In this application DoingBusinessAs is governed by POViewOnly and PurchaseOrder by
-        ' PMViewOnly. The row pass further down applies those same flags to the codes "PO" and
-        ' "PM". Any mapping change must be made in both places.
-        If CurrentAppID = IAttachService.AttachmentAppID.PurchaseOrder Then
+        ' In this application mAcctsPayable_OnlyVouchers is governed by POViewOnly and
+        ' mAcctsPayable_OnlyVendors by PMViewOnly. The row pass further down applies those same
+        ' flags to the codes "PO" and "PM". Any mapping change must be made in both places.
+        If CurrentAppID = IAttachService.AttachmentAppID.mAcctsPayable Then
             Select Case CurrentDocType
-                Case IAttachService.AttachmentDocType.DoingBusinessAs
+                Case IAttachService.AttachmentDocType.mAcctsPayable_OnlyVouchers
                     If UserSecurityManager.USERSEC_ATTACH.POViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1044,7 +1042,7 @@ Public Class frmViewFiles
                         mnuURL.Enabled = True
                         tsbURL.Enabled = True
                     End If
-                Case IAttachService.AttachmentDocType.PurchaseOrder
+                Case IAttachService.AttachmentDocType.mAcctsPayable_OnlyVendors
                     If UserSecurityManager.USERSEC_ATTACH.PMViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1056,7 +1054,7 @@ Public Class frmViewFiles
                         mnuURL.Enabled = True
                         tsbURL.Enabled = True
                     End If
-                Case IAttachService.AttachmentDocType.Requisition
+                Case IAttachService.AttachmentDocType.mAcctsPayable_OnlyRequisitions
                     If UserSecurityManager.USERSEC_ATTACH.ReqViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1068,7 +1066,7 @@ Public Class frmViewFiles
                         mnuURL.Enabled = True
                         tsbURL.Enabled = True
                     End If
-                Case IAttachService.AttachmentDocType.PaymentVoucher
+                Case IAttachService.AttachmentDocType.mAcctsPayable_OnlyPayVouchers
                     If UserSecurityManager.USERSEC_ATTACH.PVViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1080,7 +1078,7 @@ Public Class frmViewFiles
                         mnuURL.Enabled = True
                         tsbURL.Enabled = True
                     End If
-                Case IAttachService.AttachmentDocType.TableCleanup
+                Case IAttachService.AttachmentDocType.mAcctsPayable_OnlyTravClaims
                     If UserSecurityManager.USERSEC_ATTACH.TCViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1092,7 +1090,7 @@ Public Class frmViewFiles
                         mnuURL.Enabled = True
                         tsbURL.Enabled = True
                     End If
-                Case IAttachService.AttachmentDocType.ContractMaintenance
+                Case IAttachService.AttachmentDocType.mAcctsPayable_OnlyCreditMemo
                     If UserSecurityManager.USERSEC_ATTACH.CMViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1104,7 +1102,7 @@ Public Class frmViewFiles
                         mnuURL.Enabled = True
                         tsbURL.Enabled = True
                     End If
-                Case IAttachService.AttachmentDocType.ReceiptControl
+                Case IAttachService.AttachmentDocType.mAcctsPayable_OnlyRevolvingCash
                     If UserSecurityManager.USERSEC_ATTACH.RCViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1116,7 +1114,7 @@ Public Class frmViewFiles
                         mnuURL.Enabled = True
                         tsbURL.Enabled = True
                     End If
-                Case IAttachService.AttachmentDocType.ElectronicPayroll
+                Case IAttachService.AttachmentDocType.mAcctsPayable_OnlySetupPayables
                     If UserSecurityManager.USERSEC_ATTACH.EPViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1128,7 +1126,7 @@ Public Class frmViewFiles
                         mnuURL.Enabled = True
                         tsbURL.Enabled = True
                     End If
-                Case IAttachService.AttachmentDocType.CheckList
+                Case IAttachService.AttachmentDocType.mAcctsPayable_OnlyPayablesPayments
                     If UserSecurityManager.USERSEC_ATTACH.CLViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1140,7 +1138,7 @@ Public Class frmViewFiles
                         mnuURL.Enabled = True
                         tsbURL.Enabled = True
                     End If
-                Case IAttachService.AttachmentDocType.LiabilityBuilder
+                Case IAttachService.AttachmentDocType.mAcctsPayable_OnlyLiabilities
                     If UserSecurityManager.USERSEC_ATTACH.LBViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1152,7 +1150,7 @@ Public Class frmViewFiles
                         mnuURL.Enabled = True
                         tsbURL.Enabled = True
                     End If
-                Case IAttachService.AttachmentDocType.BiddingModule
+                Case IAttachService.AttachmentDocType.mAcctsPayable_OnlyAPBatch
                     If UserSecurityManager.USERSEC_ATTACH.BAViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1165,7 +1163,7 @@ Public Class frmViewFiles
                         tsbURL.Enabled = True
                     End If
             End Select
-        ElseIf CurrentAppID = IAttachService.AttachmentAppID.RoomProcessing Then
+        ElseIf CurrentAppID = IAttachService.AttachmentAppID.mAcctsRec Then
             ' This application has no doc-type split: VenViewOnly governs uploads for every doc
             ' type.
             If UserSecurityManager.USERSEC_ATTACH.VenViewOnly = True Then
@@ -1179,7 +1177,7 @@ Public Class frmViewFiles
                 mnuURL.Enabled = True
                 tsbURL.Enabled = True
             End If
-        ElseIf CurrentAppID = IAttachService.AttachmentAppID.FixedAssets Then
+        ElseIf CurrentAppID = IAttachService.AttachmentAppID.mFA Then
             If UserSecurityManager.USERSEC_ATTACH.FAViewOnly = True Then
                 mnuImport.Enabled = False
                 tsbImport.Enabled = False
@@ -1191,9 +1189,9 @@ Public Class frmViewFiles
                 mnuURL.Enabled = True
                 tsbURL.Enabled = True
             End If
-        ElseIf CurrentAppID = IAttachService.AttachmentAppID.Treasurer Then
-            ' Treasurer doc types not listed in this If chain leave the upload buttons unchanged.
-            If CurrentDocType = IAttachService.AttachmentDocType.SA Then
+        ElseIf CurrentAppID = IAttachService.AttachmentAppID.mInv Then
+            ' Inventory doc types not listed in this If chain leave the upload buttons unchanged.
+            If CurrentDocType = IAttachService.AttachmentDocType.mInv_OnlyAdjustment Then
                 If UserSecurityManager.USERSEC_ATTACH.SAViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1205,7 +1203,7 @@ Public Class frmViewFiles
                     mnuURL.Enabled = True
                     tsbURL.Enabled = True
                 End If
-            ElseIf CurrentDocType = IAttachService.AttachmentDocType.BankImport Then
+            ElseIf CurrentDocType = IAttachService.AttachmentDocType.mInv_OnlyBackIssue Then
                 If UserSecurityManager.USERSEC_ATTACH.BIViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1217,7 +1215,7 @@ Public Class frmViewFiles
                     mnuURL.Enabled = True
                     tsbURL.Enabled = True
                 End If
-            ElseIf CurrentDocType = IAttachService.AttachmentDocType.BondOrder Then
+            ElseIf CurrentDocType = IAttachService.AttachmentDocType.mInv_OnlyBackOrder Then
                 If UserSecurityManager.USERSEC_ATTACH.BOViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1229,7 +1227,7 @@ Public Class frmViewFiles
                     mnuURL.Enabled = True
                     tsbURL.Enabled = True
                 End If
-            ElseIf CurrentDocType = IAttachService.AttachmentDocType.CreditCardImport Then
+            ElseIf CurrentDocType = IAttachService.AttachmentDocType.mInv_OnlyCancelledIssue Then
                 If UserSecurityManager.USERSEC_ATTACH.CIViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1241,7 +1239,7 @@ Public Class frmViewFiles
                     mnuURL.Enabled = True
                     tsbURL.Enabled = True
                 End If
-            ElseIf CurrentDocType = IAttachService.AttachmentDocType.CashRec Then
+            ElseIf CurrentDocType = IAttachService.AttachmentDocType.mInv_OnlyCredit Then
                 If UserSecurityManager.USERSEC_ATTACH.CRViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1253,7 +1251,7 @@ Public Class frmViewFiles
                     mnuURL.Enabled = True
                     tsbURL.Enabled = True
                 End If
-            ElseIf CurrentDocType = IAttachService.AttachmentDocType.InvestmentStmt Then
+            ElseIf CurrentDocType = IAttachService.AttachmentDocType.mInv_OnlyIssue Then
                 If UserSecurityManager.USERSEC_ATTACH.ISViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1265,7 +1263,7 @@ Public Class frmViewFiles
                     mnuURL.Enabled = True
                     tsbURL.Enabled = True
                 End If
-            ElseIf CurrentDocType = IAttachService.AttachmentDocType.SaleOrder Then
+            ElseIf CurrentDocType = IAttachService.AttachmentDocType.mInv_OnlySales Then
                 If UserSecurityManager.USERSEC_ATTACH.SOViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1277,7 +1275,7 @@ Public Class frmViewFiles
                     mnuURL.Enabled = True
                     tsbURL.Enabled = True
                 End If
-            ElseIf CurrentDocType = IAttachService.AttachmentDocType.SpecialReceipt Then
+            ElseIf CurrentDocType = IAttachService.AttachmentDocType.mInv_OnlyReceipts Then
                 If UserSecurityManager.USERSEC_ATTACH.SRViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1289,7 +1287,7 @@ Public Class frmViewFiles
                     mnuURL.Enabled = True
                     tsbURL.Enabled = True
                 End If
-            ElseIf CurrentDocType = IAttachService.AttachmentDocType.StudentKit Then
+            ElseIf CurrentDocType = IAttachService.AttachmentDocType.mInv_OnlyStockItem Then
                 If UserSecurityManager.USERSEC_ATTACH.SKViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1302,9 +1300,9 @@ Public Class frmViewFiles
                     tsbURL.Enabled = True
                 End If
             End If
-        ElseIf CurrentAppID = IAttachService.AttachmentAppID.GeneralLedger Then
+        ElseIf CurrentAppID = IAttachService.AttachmentAppID.mGL Then
             ' General Ledger doc types not listed here leave the upload buttons unchanged.
-            If CurrentDocType = IAttachService.AttachmentDocType.DC Then
+            If CurrentDocType = IAttachService.AttachmentDocType.mGL_OnlyDepositCash Then
                 If UserSecurityManager.USERSEC_ATTACH.DCViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1316,7 +1314,7 @@ Public Class frmViewFiles
                     mnuURL.Enabled = True
                     tsbURL.Enabled = True
                 End If
-            ElseIf CurrentDocType = IAttachService.AttachmentDocType.JournalEntry Then
+            ElseIf CurrentDocType = IAttachService.AttachmentDocType.mGL_OnlyJournalEntries Then
                 If UserSecurityManager.USERSEC_ATTACH.JEViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1328,7 +1326,7 @@ Public Class frmViewFiles
                     mnuURL.Enabled = True
                     tsbURL.Enabled = True
                 End If
-            ElseIf CurrentDocType = IAttachService.AttachmentDocType.TransferFunds Then
+            ElseIf CurrentDocType = IAttachService.AttachmentDocType.mGL_OnlyCashXFers_TF Then
                 If UserSecurityManager.USERSEC_ATTACH.TFViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1340,7 +1338,7 @@ Public Class frmViewFiles
                     mnuURL.Enabled = True
                     tsbURL.Enabled = True
                 End If
-            ElseIf CurrentDocType = IAttachService.AttachmentDocType.TransferVoucher Then
+            ElseIf CurrentDocType = IAttachService.AttachmentDocType.mGL_OnlyCashXFers_TV Then
                 If UserSecurityManager.USERSEC_ATTACH.TVViewOnly = True Then
                     mnuImport.Enabled = False
                     tsbImport.Enabled = False
@@ -1353,11 +1351,11 @@ Public Class frmViewFiles
                     tsbURL.Enabled = True
                 End If
             End If
-        ElseIf CurrentAppID = IAttachService.AttachmentAppID.Tax Then
-            ' Tax doc types other than TaxProperty and TaxQuote leave the upload buttons
+        ElseIf CurrentAppID = IAttachService.AttachmentAppID.mPayroll Then
+            ' Payroll doc types other than the two transfer types leave the upload buttons
             ' unchanged.
             Select Case CurrentDocType
-                Case IAttachService.AttachmentDocType.TaxProperty
+                Case IAttachService.AttachmentDocType.mPayroll_OnlyTransfers
                     If UserSecurityManager.USERSEC_ATTACH.TPViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1369,7 +1367,7 @@ Public Class frmViewFiles
                         mnuURL.Enabled = True
                         tsbURL.Enabled = True
                     End If
-                Case IAttachService.AttachmentDocType.TaxQuote
+                Case IAttachService.AttachmentDocType.mPayroll_OnlyTransfersXFund
                     If UserSecurityManager.USERSEC_ATTACH.TQViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1382,11 +1380,11 @@ Public Class frmViewFiles
                         tsbURL.Enabled = True
                     End If
             End Select
-        ElseIf CurrentAppID = IAttachService.AttachmentAppID.HumanResources Then
+        ElseIf CurrentAppID = IAttachService.AttachmentAppID.mHR Then
             Select Case CurrentDocType
                 ' All three HR doc types share HRViewOnly. In the row pass below, their rows are
                 ' expected to carry the code "HR" in column 0.
-                Case IAttachService.AttachmentDocType.EmployeeMaster, IAttachService.AttachmentDocType.PositionControl, IAttachService.AttachmentDocType.AbsenceMaintenance
+                Case IAttachService.AttachmentDocType.mHR_NewPosition, IAttachService.AttachmentDocType.mHR_Replacement, IAttachService.AttachmentDocType.mHR_ExtraTime
                     If UserSecurityManager.USERSEC_ATTACH.HRViewOnly = True Then
                         mnuImport.Enabled = False
                         tsbImport.Enabled = False
@@ -1426,7 +1424,7 @@ Public Class frmViewFiles
                 ' application ID not handled by this Select Case leaves the four row-action pairs
                 ' in whatever state they already had.
                 Select Case CurrentAppID
-                    Case IAttachService.AttachmentAppID.PurchaseOrder
+                    Case IAttachService.AttachmentAppID.mAcctsPayable
                         Select Case grdMain.GetCellValue(0, grdMain.GetCurrentRow).ToString.Trim
                             ' Each case below follows one pattern. When the flag is view-only,
                             ' Delete, Undelete and Change Description are turned off. Otherwise
@@ -1813,9 +1811,9 @@ Public Class frmViewFiles
                                 mnuChangeURL.Enabled = False
                                 tsbChangeURL.Enabled = False
                         End Select
-                    ' RoomProcessing does not look at the code in column 0; VenViewOnly governs
+                    ' Accounts receivable does not look at the code in column 0; VenViewOnly governs
                     ' every row.
-                    Case IAttachService.AttachmentAppID.RoomProcessing
+                    Case IAttachService.AttachmentAppID.mAcctsRec
                         If UserSecurityManager.USERSEC_ATTACH.VenViewOnly = True Then
                             mnuUnDelete.Enabled = False
                             tsbUnDelete.Enabled = False
@@ -1849,7 +1847,7 @@ Public Class frmViewFiles
                             tsbChangeURL.Enabled = False
                         End If
                     ' Only the code "FA" gets row actions in Fixed Assets.
-                    Case IAttachService.AttachmentAppID.FixedAssets
+                    Case IAttachService.AttachmentAppID.mFA
                         Select Case grdMain.GetCellValue(0, grdMain.GetCurrentRow).ToString.Trim
                             Case "FA"
                                 If UserSecurityManager.USERSEC_ATTACH.FAViewOnly = True Then
@@ -1894,9 +1892,9 @@ Public Class frmViewFiles
                                 mnuChangeURL.Enabled = False
                                 tsbChangeURL.Enabled = False
                         End Select
-                    ' Treasurer codes match the doc types that the first pass checks, each tied to
+                    ' Inventory codes match the doc types that the first pass checks, each tied to
                     ' its own ViewOnly flag.
-                    Case IAttachService.AttachmentAppID.Treasurer
+                    Case IAttachService.AttachmentAppID.mInv
                         Select Case grdMain.GetCellValue(0, grdMain.GetCurrentRow).ToString.Trim
                             Case "SA"
                                 If UserSecurityManager.USERSEC_ATTACH.SAViewOnly = True Then
@@ -2207,7 +2205,7 @@ Public Class frmViewFiles
                         End Select
                     ' General Ledger uses the codes DC, JE, TF and TV, each tied to its own
                     ' ViewOnly flag.
-                    Case IAttachService.AttachmentAppID.GeneralLedger
+                    Case IAttachService.AttachmentAppID.mGL
 
                         Select Case grdMain.GetCellValue(0, grdMain.GetCurrentRow).ToString.Trim
                             Case "DC"
@@ -2353,8 +2351,8 @@ Public Class frmViewFiles
                                 tsbChangeURL.Enabled = False
                         End Select
 
-                    ' Tax uses the codes TP and TQ, each tied to its own ViewOnly flag.
-                    Case IAttachService.AttachmentAppID.Tax
+                    ' Payroll uses the codes TP and TQ, each tied to its own ViewOnly flag.
+                    Case IAttachService.AttachmentAppID.mPayroll
                         Select Case grdMain.GetCellValue(0, grdMain.GetCurrentRow).ToString.Trim
                             Case "TP"
                                 If UserSecurityManager.USERSEC_ATTACH.TPViewOnly = True Then
@@ -2433,7 +2431,7 @@ Public Class frmViewFiles
                                 tsbChangeURL.Enabled = False
                         End Select
                     ' Human Resources uses the single code "HR" for all three of its doc types.
-                    Case IAttachService.AttachmentAppID.HumanResources
+                    Case IAttachService.AttachmentAppID.mHR
                         Select Case grdMain.GetCellValue(0, grdMain.GetCurrentRow).ToString.Trim
                             Case "HR"
                                 If UserSecurityManager.USERSEC_ATTACH.HRViewOnly = True Then

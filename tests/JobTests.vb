@@ -246,7 +246,7 @@ Public Class JobTests
                 Dim requisitions = OpenViewFiles(key)
                 Assert.True(requisitions.tsbImport.Enabled AndAlso requisitions.tsbURL.Enabled)
                 ' Purchase orders are only viewed in the tests' security records.
-                Dim orders = OpenViewFiles(key, DocType.DoingBusinessAs)
+                Dim orders = OpenViewFiles(key, DocType.mAcctsPayable_OnlyVouchers)
                 Assert.False(orders.tsbImport.Enabled OrElse orders.tsbURL.Enabled OrElse orders.mnuImport.Enabled)
                 Assert.False(orders.tsbDelete.Enabled OrElse orders.tsbChangeDesc.Enabled)
             End Sub)
