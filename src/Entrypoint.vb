@@ -175,7 +175,6 @@ Public Class Entrypoint
         If (Not attachmentData Is Nothing) AndAlso attachmentData.HasFiles AndAlso attachmentData.Attachment_DataSet.Tables(0).Rows.Count > attachmentIndex Then
 
             DgvSelRow = attachmentData.Attachment_DataSet.Tables(0).Rows(attachmentIndex)
-            vFileData = New AttachmentObjects.AttachmentsRetrieveFileData()
 
             Try
                 If CStr(DgvSelRow.Item("gFileType")).Trim = "URL" Then
